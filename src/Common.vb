@@ -114,6 +114,7 @@ Public Class Common
             ' The number -1 is converted to the text "-1".
             .WriteStartElement("PrintFullPage") : .WriteString(-1) : .WriteEndElement()
             .WriteStartElement("ArchiveFiles") : .WriteString(-1) : .WriteEndElement()
+            .WriteStartElement("PrintSeparateDocs") : .WriteString(0) : .WriteEndElement()
             .WriteStartElement("LogErrors") : .WriteString("False") : .WriteEndElement()
             .WriteStartElement("LogWebCalls") : .WriteString("False") : .WriteEndElement()
             .WriteStartElement("LogUi") : .WriteString("False") : .WriteEndElement()

@@ -56,7 +56,7 @@ Public Class frmMain
         End If
 
         'Config file is gone, create it
-        If Not File.Exists("config.lpm") Then
+        If Not File.Exists(_baseDir & "config.lpm") Then
             CreateConfigFile()
             If ReadRegistry("LogUi") = "True" Then
                 Write_To_Log("Created config file", "UI")
@@ -214,6 +214,12 @@ Public Class frmMain
                 If Common.ReadRegistry("TimeOut") <> "" Then
                     request.Timeout = Common.ReadRegistry("TimeOut")
                 End If
+                If sService = "GetOrderPdfProduction" Then
+                    request.Accept = ("application/pdf")
+                Else
+                    request.ContentType = "text/xml"
+                    request.Accept = "Application/xml"
+                End If
 
                 'Gets back the response
                 Dim response As HttpWebResponse = DirectCast(request.GetResponse(), HttpWebResponse)
@@ -224,20 +230,17 @@ Public Class frmMain
                 ' The production service returns the PDF itself. Any other service returns XML
                 ' with an image URL that is fetched and laid out locally.
                 If sService = "GetOrderPdfProduction" Then   'to return the generated pdf
-                    request.Accept = ("application/pdf")
 
                     'Stream the response stream into a pdf file
                     Using fs As System.IO.FileStream = System.IO.File.Create(lstData(i).FilePath)
                         s.CopyTo(fs)
                     End Using
+                    response.Close()
                     If bLogWebCalls Then
                         Write_To_Log("GetOrderPDF Url Called: " & sUrl.Replace(sCode, "?key=***"), "WEBCALL")
                     End If
 
                 Else
-                    request.ContentType = "text/xml"
-                    request.Accept = "Application/xml"
-
                     'Get the xml from scene7
                     Using streamReader As New StreamReader(s)
                         sXml = streamReader.ReadToEnd()
@@ -306,6 +309,7 @@ Public Class frmMain
                     Dim memoryStream As New MemoryStream()
 
                     responseStream.CopyTo(memoryStream)
+                    responsePost.Close()
 
                     ' http://www.dotnetperls.com/timeout
                     Dim dStart As DateTime = Date.Now
@@ -314,9 +318,8 @@ Public Class frmMain
                             Dim bTimedOut As Boolean = False
                             If Common.ReadRegistry("TimeOut") <> "" Then
                                 ' The TimeOut setting is in milliseconds and is converted to
-                                ' seconds here: 30000 becomes 30. It has to fit an Int16, so at
-                                ' most 32767.
-                                TIMEOUT_PERIOD = Convert.ToInt16(Common.ReadRegistry("TimeOut")) / 1000
+                                ' seconds here: 30000 becomes 30.
+                                TIMEOUT_PERIOD = Convert.ToInt32(Common.ReadRegistry("TimeOut")) / 1000
                             End If
                             ' This polls every 500 ms until the stream reaches the expected length
                             ' or TIMEOUT_PERIOD seconds have passed since dStart.
@@ -871,7 +874,7 @@ CleanUp:
 
 
         'Get the path to the executable that will run the pdf or doc
-        Dim arguement As String = Nothing
+        Dim arguement As String = ""
         retVal = FindExecutable(actualPdfPath, arguement, sPdfDirectory)
         ' The exe path is everything before the first null character in the buffer.
         sExeName = Mid(sPdfDirectory, 1, InStr(sPdfDirectory, vbNullChar) - 1)
@@ -965,7 +968,7 @@ CleanUp:
         Try
             ' Without overwrite, the copy fails if an exported file already exists there, and the
             ' error box is shown.
-            File.Copy("config.lpm", dir)
+            File.Copy(_baseDir & "config.lpm", dir)
 
         Catch ex As Exception
             MessageBox.Show("Unable to export the config file!" & vbNewLine & vbNewLine & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -986,7 +989,7 @@ CleanUp:
             ' If the dialog is cancelled, FileName is empty, so the copy throws and the error box
             ' is shown.
             fBrowser.ShowDialog()
-            File.Copy(fBrowser.FileName, "config.lpm", True)
+            File.Copy(fBrowser.FileName, _baseDir & "config.lpm", True)
         Catch ex As Exception
             MessageBox.Show("Unable to import the config file!" & vbNewLine & vbNewLine & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
