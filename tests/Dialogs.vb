@@ -24,8 +24,8 @@ Public Class Dialogs
         Dim timer As New Timer With {.Interval = 200}
         AddHandler timer.Tick,
             Sub()
-                Dim open = Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible AndAlso f.Modal AndAlso Not answered.Contains(f)).ToList()
-                Dim wanted = If(_answers.Count > 0, open.FirstOrDefault(Function(f) f.Text = _answers.Peek().Key), Nothing)
+                Dim open = Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible AndAlso f.Modal).ToList()
+                Dim wanted = If(_answers.Count > 0, open.FirstOrDefault(Function(f) f.Text = _answers.Peek().Key AndAlso Not answered.Contains(f)), Nothing)
                 If wanted IsNot Nothing Then
                     lastAnswer = Date.Now
                     answered.Add(wanted)
@@ -37,6 +37,7 @@ Public Class Dialogs
                                                       Catch ex As Exception
                                                           failure = If(failure, ex)
                                                       End Try
+                                                      answered.Remove(wanted)
                                                   End Sub))
                 ElseIf open.Count > 0 AndAlso (Date.Now - lastAnswer).TotalSeconds > 60 Then
                     _unexpected.Add(open.Last().Text)

@@ -1,6 +1,8 @@
 /* Stand-in for shell32.dll's FindExecutableA, which Mono loads here as libshell32.so for the
- * Declare in Common.vb. The one association it knows is .pdf, which opens with the PDF reader
- * stand-in whose full path is given at build time as PDF_READER. */
+ * Declare in Common.vb. It takes Windows-style paths (backslashes) as well. The one association it
+ * knows is .pdf, which opens with the PDF reader stand-in whose full path is given at build time
+ * as PDF_READER. */
+#include <limits.h>
 #include <string.h>
 #include <strings.h>
 #include <unistd.h>
@@ -11,10 +13,19 @@
 
 long FindExecutableA(const char *file, const char *directory, char *result)
 {
-    const char *extension = strrchr(file, '.');
+    char path[PATH_MAX];
+    char *c;
+    const char *extension;
 
-    if (access(file, F_OK) != 0)
+    result[0] = '\0';
+    strncpy(path, file, PATH_MAX - 1);
+    path[PATH_MAX - 1] = '\0';
+    for (c = path; *c; c++)
+        if (*c == '\\')
+            *c = '/';
+    if (access(path, F_OK) != 0)
         return SE_ERR_FNF;
+    extension = strrchr(path, '.');
     if (extension == NULL || strcasecmp(extension, ".pdf") != 0)
         return SE_ERR_NOASSOC;
     strncpy(result, PDF_READER, RESULT_SIZE - 1);
