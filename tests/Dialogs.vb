@@ -2,7 +2,7 @@ Imports System.Reflection
 
 ''' <summary>
 ''' Runs a job of the program and answers the modal windows that it opens, in order, each found by
-''' its title. A window that no answer names is closed after a minute, so a job can't hang the run.
+''' its title. A window that no answer names is ended after half a minute, so a job can't hang the run.
 ''' </summary>
 Public Class Dialogs
     Private ReadOnly _answers As New Queue(Of KeyValuePair(Of String, Action(Of Form)))
@@ -39,9 +39,13 @@ Public Class Dialogs
                                                       End Try
                                                       answered.Remove(wanted)
                                                   End Sub))
-                ElseIf open.Count > 0 AndAlso (Date.Now - lastAnswer).TotalSeconds > 60 Then
-                    _unexpected.Add(open.Last().Text)
-                    open.Last().Close()
+                ElseIf open.Count > 0 AndAlso (Date.Now - lastAnswer).TotalSeconds > 30 Then
+                    ' Ends the job the shortest way that the window offers.
+                    Dim unexpected As Form = open.Last()
+                    _unexpected.Add(unexpected.Text)
+                    lastAnswer = Date.Now
+                    Dim button As Button = {"Abort", "Yes", "Cancel", "OK", "Ok"}.Select(Function(t) FindControl(Of Button)(unexpected, Function(b) b.Text = t)).FirstOrDefault(Function(b) b IsNot Nothing)
+                    If button Is Nothing Then unexpected.Close() Else button.PerformClick()
                 End If
             End Sub
         timer.Start()
