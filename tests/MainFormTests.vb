@@ -112,8 +112,9 @@ Public Class MainFormTests
             End Sub).Run(Sub() Main.DebuggingToolStripMenuItem.PerformClick())
         Assert.Equal({"True", "True", "True"}, {Common.ReadRegistry("LogUi"), Common.ReadRegistry("LogWebCalls"), Common.ReadRegistry("LogErrors")})
 
+        ' A new main window loads as the next run of the program does.
         Main.Dispose()
-        Dim restarted As frmMain = Main
+        Main.Show()
         Assert.Contains(vbTab & "UI" & vbTab & "Loaded frmMain", File.ReadAllText(Common._logFilePath & Common._logFileName))
     End Sub
 
