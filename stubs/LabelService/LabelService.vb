@@ -38,8 +38,11 @@ Module LabelService
                 query = reader.ReadToEnd()
             End Using
         End If
-        Dim values As Dictionary(Of String, String) = ParseQuery(query)
         Console.WriteLine(context.Request.HttpMethod & " " & service & " " & query)
+        ' The key and the XML switch are the request's own, not the label's values.
+        Dim values As Dictionary(Of String, String) = ParseQuery(query)
+        values.Remove("key")
+        values.Remove("XML")
 
         Select Case service
             Case "GetOrderPdfProduction"
@@ -48,7 +51,7 @@ Module LabelService
                 Send(context, "application/pdf", LabelPdf(values, Math.Max(count, 1)))
             Case "GetOrderS7url"
                 Dim imageUrl As String = "http://127.0.0.1:" & context.Request.Url.Port & "/label?" &
-                    String.Join("&", values.Where(Function(v) v.Key <> "key" AndAlso v.Key <> "XML").Select(Function(v) v.Key & "=" & Uri.EscapeDataString(v.Value)))
+                    String.Join("&", values.Select(Function(v) v.Key & "=" & Uri.EscapeDataString(v.Value)))
                 Dim ns As XNamespace = ResponseNamespace
                 Dim xml As New XElement(ns + "ResponseGetOrderS7url",
                                         New XElement(ns + "Status", "Success"),
@@ -100,7 +103,7 @@ Module LabelService
             doc.Open()
             For n = 1 To count
                 If n > 1 Then doc.NewPage()
-                For Each v In values.Where(Function(p) p.Key <> "key" AndAlso p.Key <> "XML")
+                For Each v In values
                     doc.Add(New Paragraph(v.Key & ": " & v.Value, font))
                 Next
             Next
