@@ -126,9 +126,9 @@ Public Class Common
     End Sub
 
     ''' <summary>
-    ''' Returns the inner XML of the first element with this name at any depth, so escaped text
-    ''' stays escaped, e.g. "&amp;amp;" rather than "&amp;". Returns "" when nothing matches or
-    ''' reading fails.
+    ''' Returns the inner XML of the first element with this name at any depth, without the
+    ''' whitespace around it, so escaped text stays escaped, e.g. "&amp;amp;" rather than "&amp;".
+    ''' Returns "" when nothing matches or reading fails.
     ''' </summary>
     Public Shared Function ReadRegistry(ByVal name As String) As String
         If File.Exists(_baseDir & "config.lpm") = False Then
@@ -140,7 +140,7 @@ Public Class Common
                 While reader.Read()
                     If reader.NodeType = XmlNodeType.Element Then
                         If reader.Name = name Then
-                            Return reader.ReadInnerXml().ToString()
+                            Return reader.ReadInnerXml().ToString().Trim()
                         End If
                     End If
                 End While

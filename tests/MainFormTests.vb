@@ -61,6 +61,7 @@ Public Class MainFormTests
         Call New Dialogs().Answer("Printer Setup",
             Sub(f)
                 Dim setup = DirectCast(f, frmPrinterSetup)
+                Assert.Equal("PDF", setup.cboPrinter.Text)
                 Assert.Contains("PDF", setup.cboPrinter.Items.Cast(Of String)())
                 paper = setup.cboPaperSize.Items(0)
                 setup.cboPrinter.Text = "PDF"

@@ -19,7 +19,6 @@ Public Class PrintTests
         Common.WriteToRegistry("PdfUrl", service.Url)
         Common.WriteToRegistry("LastFilePath", _orders)
         Common.WriteToRegistry("ArchivePath", _archive)
-        Common.WriteToRegistry("Printer", "PDF")
         Directory.CreateDirectory(_printed)
     End Sub
 
@@ -33,14 +32,16 @@ Public Class PrintTests
     End Sub
 
     ''' <summary>
-    ''' Runs Print Labels, answering each Finished Printing window once CUPS has printed the
-    ''' expected number of files. Returns the pages of the merged PDF handed to the reader.
+    ''' Runs Print Labels with no printer chosen, so on CUPS's default printer, answering each
+    ''' Finished Printing window once CUPS has printed the expected number of files. Returns the
+    ''' pages of the merged PDF handed to the reader.
     ''' </summary>
     Private Function PrintOrders(ByVal service As String, ByVal prints As Integer, ByVal finishedWindows As Integer) As Integer
         Common.WriteToRegistry("service", service)
         WriteOrders()
         Dim before As Integer = Directory.GetFiles(_printed).Length
         Dim mergedPages As Integer = 0
+        Assert.Equal("PDF", Main.lblPrinter.Text)
         Dim dialogs As New Dialogs()
         For i = 1 To finishedWindows
             dialogs.Answer("Finished Printing",
