@@ -169,28 +169,28 @@ Public Class frmMain
             Dim sService As String = Common.ReadRegistry("service")
 
             sCode = "?key=YOUR_API_KEY"
-            sLabelId = "&savedLabelID=" & lstData(i).LabelId
+            sLabelId = "&savedLabelID=" & Uri.EscapeDataString(lstData(i).LabelId)
             sImageRes = "&imageRes=600"
-            sTier = "&tier=" & lstData(i).Tier
-            sVintage = "&vintage=" & lstData(i).Vintage
-            sVarData = "&varietalAppWineTypeData=" & lstData(i).VarData
-            sCustom = "&customMiscWineLabelInfo=" & lstData(i).MiscWineInfo
-            sProduction = "&productionStatement=" & lstData(i).PrdStatement
-            sBottleSize = "&bottleSize=" & lstData(i).BotSize
-            sSku = "&SKU=" & lstData(i).Sku
-            sAlcohol_Content = "&alcoholContent=" & lstData(i).Alc_Content
-            sSequenceNumber = "&sequence=" & lstData(i).Sequence
+            sTier = "&tier=" & Uri.EscapeDataString(lstData(i).Tier)
+            sVintage = "&vintage=" & Uri.EscapeDataString(lstData(i).Vintage)
+            sVarData = "&varietalAppWineTypeData=" & Uri.EscapeDataString(lstData(i).VarData)
+            sCustom = "&customMiscWineLabelInfo=" & Uri.EscapeDataString(lstData(i).MiscWineInfo)
+            sProduction = "&productionStatement=" & Uri.EscapeDataString(lstData(i).PrdStatement)
+            sBottleSize = "&bottleSize=" & Uri.EscapeDataString(lstData(i).BotSize)
+            sSku = "&SKU=" & Uri.EscapeDataString(lstData(i).Sku)
+            sAlcohol_Content = "&alcoholContent=" & Uri.EscapeDataString(lstData(i).Alc_Content)
+            sSequenceNumber = "&sequence=" & Uri.EscapeDataString(lstData(i).Sequence)
             ' Ids longer than 8 characters are cut to their first 8. "ABCDEFGHIJ" is sent as
             ' "ABCDEFGH" in both ID and IdNo.
             If lstData(i).LabelId.Length > 8 Then
-                sID = "&ID=" & lstData(i).LabelId.Substring(0, 8)
-                sIdNo = "&IdNo=" & lstData(i).LabelId.Substring(0, 8)
+                sID = "&ID=" & Uri.EscapeDataString(lstData(i).LabelId.Substring(0, 8))
+                sIdNo = "&IdNo=" & Uri.EscapeDataString(lstData(i).LabelId.Substring(0, 8))
             Else
-                sID = "&ID=" & lstData(i).LabelId
-                sIdNo = "&IdNo=" & lstData(i).LabelId
+                sID = "&ID=" & Uri.EscapeDataString(lstData(i).LabelId)
+                sIdNo = "&IdNo=" & Uri.EscapeDataString(lstData(i).LabelId)
             End If
-            sOrderNo = "&OrderNo=" & lstData(i).OrderNum
-            sSEQ = "&SequenceNo=" & lstData(i).ShipmentId
+            sOrderNo = "&OrderNo=" & Uri.EscapeDataString(lstData(i).OrderNum)
+            sSEQ = "&SequenceNo=" & Uri.EscapeDataString(lstData(i).ShipmentId)
             sNumLabels = "&NumberOfLabels=" & lstData(i).Qty
 
             ' sCode begins with "?", so it has to follow the service name directly. Every other
@@ -323,10 +323,10 @@ Public Class frmMain
                             End If
                             ' This polls every 500 ms until the stream reaches the expected length
                             ' or TIMEOUT_PERIOD seconds have passed since dStart.
-                            Do While memoryStream.Length < response.ContentLength And DateDiff(DateInterval.Second, dStart, Date.Now) <= TIMEOUT_PERIOD
+                            Do While memoryStream.Length < responsePost.ContentLength And DateDiff(DateInterval.Second, dStart, Date.Now) <= TIMEOUT_PERIOD
                                 Threading.Thread.Sleep(500)
                             Loop
-                            If memoryStream.Length < response.ContentLength Then
+                            If memoryStream.Length < responsePost.ContentLength Then
                                 Dim ex As New Exception("This label is taking longer than expected to load.")
                                 Throw ex
                             End If
@@ -653,11 +653,9 @@ CleanUp:
 
         If folderBrowser.ShowDialog = Windows.Forms.DialogResult.OK Then
             lblFilePath.Text = folderBrowser.SelectedPath
+            Common.WriteToRegistry("LastFilePath", folderBrowser.SelectedPath)
         End If
 
-        ' If the dialog is cancelled, SelectedPath still holds the preset value, so the same path
-        ' is written back.
-        Common.WriteToRegistry("LastFilePath", folderBrowser.SelectedPath)
         UpdateForm()
 
 
@@ -795,11 +793,12 @@ CleanUp:
                 Exit While
             End While
 
-            ' With headers the first line is skipped. Every remaining line, blank ones included,
-            ' must have at least 15 tab-separated fields, because indexes 0 to 14 are read below.
+            ' With headers the first line is skipped. Indexes 0 to 14 are read below, so a line
+            ' with fewer than 15 tab-separated fields, a blank one included, is skipped.
             For i = iHeaderOffset To lines.Count - 1
                 Dim sValue As String = lines(i)
                 Dim arr() As String = sValue.Split(Chr(9))
+                If arr.Length <= TxtFile.SKU_ID Then Continue For
                 Dim lbl As New Label
                 With lbl
                     .OrderNum = arr(TxtFile.ORDER)

@@ -35,8 +35,8 @@ Public Class frmPrinterSetup
     Private Sub UpdateForm()
         Dim objPaperSize As PaperSize
 
-        ' ps is created without a printer name, so its paper sizes are those of the system default
-        ' printer, not the printer chosen in cboPrinter.
+        ' ps is created without a printer name, so it starts on the system default printer. The
+        ' paper sizes listed are those of the printer that the dialog opens with.
         Dim ps As New PrinterSettings
         'Populate list of printers
         Me.cboPrinter.Items.Clear()
@@ -60,13 +60,18 @@ Public Class frmPrinterSetup
             Me.cboPaperSize.Text = ""
 
             'Load paper sizes options
-            For Each objPaperSize In ps.PaperSizes
-                Me.cboPaperSize.Items.Add(objPaperSize.PaperName)
+            ' A printer whose sizes can't be read leaves the list empty, and the flags below still load.
+            Try
+                ps.PrinterName = Me.cboPrinter.Text
+                For Each objPaperSize In ps.PaperSizes
+                    Me.cboPaperSize.Items.Add(objPaperSize.PaperName)
 
-                If ReadRegistry("PaperSize") = objPaperSize.PaperName Then
-                    Me.cboPaperSize.Text = ReadRegistry("PaperSize")
-                End If
-            Next
+                    If ReadRegistry("PaperSize") = objPaperSize.PaperName Then
+                        Me.cboPaperSize.Text = ReadRegistry("PaperSize")
+                    End If
+                Next
+            Catch ex As Exception
+            End Try
 
             'Set Default Paper Size if missing
             If Me.cboPaperSize.Text = "" Then

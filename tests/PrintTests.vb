@@ -23,31 +23,37 @@ Public Class PrintTests
     End Sub
 
     ''' <summary>
-    ''' Order files with a header line and the 15 tab-separated columns that frmMain reads.
+    ''' Order files with a header line and the 15 tab-separated columns that frmMain reads, one
+    ''' value holding characters that a URL gives a meaning to, and a blank last line.
     ''' </summary>
     Private Sub WriteOrders()
-        Dim line = Function(order As String, qty As Integer, id As String, bottle As String) String.Join(vbTab, {order, "S1", "P-" & id, qty, id, "SKU-" & id, "Desc " & id, "Merlot", "2019", "Reserve", "Produced by Test Cellars", "Estate", "13.5%", bottle, "7" & qty})
+        Dim line = Function(order As String, qty As Integer, id As String, bottle As String) String.Join(vbTab, {order, "S1", "P-" & id, qty, id, "SKU-" & id, "Desc " & id, "Merlot", "2019", "Reserve", "Produced by Test Cellars", "Smith & Sons #1", "13.5%", bottle, "7" & qty})
         File.WriteAllLines(Path.Combine(_orders, "order1001.txt"), {"header", line("1001", 2, "LBL1", "750ml"), line("1001", 3, "LBL2", "375ml")})
-        File.WriteAllLines(Path.Combine(_orders, "order1002.txt"), {"header", line("1002", 4, "LONGLABELID9", "750ml")})
+        File.WriteAllLines(Path.Combine(_orders, "order1002.txt"), {"header", line("1002", 4, "LONGLABELID9", "750ml"), ""})
     End Sub
 
     ''' <summary>
     ''' Runs Print Labels with no printer chosen, so on CUPS's default printer, answering each
     ''' Finished Printing window once CUPS has printed the expected number of files. Returns the
-    ''' pages of the merged PDF handed to the reader.
+    ''' pages of the merged PDF handed to the reader, whose text shows the values sent.
     ''' </summary>
     Private Function PrintOrders(ByVal service As String, ByVal prints As Integer, ByVal finishedWindows As Integer) As Integer
         Common.WriteToRegistry("service", service)
         WriteOrders()
         Dim before As Integer = Directory.GetFiles(_printed).Length
         Dim mergedPages As Integer = 0
+        Dim mergedText As String = ""
         Assert.Equal("PDF", Main.lblPrinter.Text)
         Dim dialogs As New Dialogs()
         For i = 1 To finishedWindows
             dialogs.Answer("Finished Printing",
                 Sub(f)
                     Dim finished = DirectCast(f, frmFinished)
-                    If mergedPages = 0 Then mergedPages = New PdfReader(CStr(finished.MergedFile)).NumberOfPages
+                    If mergedPages = 0 Then
+                        Dim merged As New PdfReader(CStr(finished.MergedFile))
+                        mergedPages = merged.NumberOfPages
+                        mergedText = String.Concat(Enumerable.Range(1, merged.XrefSize - 1).Select(Function(n) merged.GetPdfObject(n)).OfType(Of PrStream)().Select(Function(st) Text.Encoding.ASCII.GetString(PdfReader.GetStreamBytes(st))))
+                    End If
                     Dim waited As Date = Date.Now
                     While Directory.GetFiles(_printed).Length < before + prints AndAlso (Date.Now - waited).TotalSeconds < 60
                         Threading.Thread.Sleep(200)
@@ -62,12 +68,15 @@ Public Class PrintTests
         Assert.Equal({"order1001", "order1002"}.Select(Function(n) "Printed_" & day.Year & "-" & day.Month & "-" & day.Day & "_" & n & ".txt"),
                      Directory.GetFiles(_archive).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(n) n))
         Assert.Empty(Directory.GetFiles(_orders))
+        Assert.Contains("(customMiscWineLabelInfo: Smith & Sons #1)", mergedText)
         Return mergedPages
     End Function
 
     <Fact>
     Public Sub PrintLabels_GetOrderS7url_PrintsTheLabelsLaidOutThreeUpAndArchivesTheOrders()
-        ' Quantities 2, 3 and 4 become 2, 5 and 5 (full pages): 1 + 2 + 2 Legal pages.
+        ' A time-out of a minute, in milliseconds. Quantities 2, 3 and 4 become 2, 5 and 5 (full
+        ' pages): 1 + 2 + 2 Legal pages.
+        Common.WriteToRegistry("TimeOut", 60000)
         Assert.Equal(5, PrintOrders("GetOrderS7url", 1, 1))
     End Sub
 
