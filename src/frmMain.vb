@@ -332,11 +332,11 @@ Public Class frmMain
                             End If
                             Exit While
                         Catch ex As Exception
-                            Dim dlgResult As MsgBoxResult
+                            Dim dlgResult As DialogResult
                             dlgResult = MessageBox.Show(ex.Message, "Downloading Label", MessageBoxButtons.AbortRetryIgnore, MessageBoxIcon.Exclamation)
-                            If dlgResult = MsgBoxResult.Abort Then
-                                Dim confirmResult As MsgBoxResult = MessageBox.Show("Are you sure you want to stop printing labels?", "Abort Printing", MessageBoxButtons.YesNo)
-                                If confirmResult = MsgBoxResult.Yes Then
+                            If dlgResult = DialogResult.Abort Then
+                                Dim confirmResult As DialogResult = MessageBox.Show("Are you sure you want to stop printing labels?", "Abort Printing", MessageBoxButtons.YesNo)
+                                If confirmResult = DialogResult.Yes Then
                                     If bLogWebCalls Then
                                         Write_To_Log("Timeout downloading memory stream: Aborted", "WEBCALL")
                                     End If
@@ -347,9 +347,9 @@ Public Class frmMain
                                 End If
                                 Continue While
                             End If
-                            If dlgResult = MsgBoxResult.Ignore Then
-                                Dim skipResult As MsgBoxResult = MessageBox.Show("Are you sure you want to skip this label?", "Skip Label", MessageBoxButtons.YesNo)
-                                If skipResult = MsgBoxResult.Yes Then
+                            If dlgResult = DialogResult.Ignore Then
+                                Dim skipResult As DialogResult = MessageBox.Show("Are you sure you want to skip this label?", "Skip Label", MessageBoxButtons.YesNo)
+                                If skipResult = DialogResult.Yes Then
                                     If bLogWebCalls Then
                                         Write_To_Log("Timeout downloading memory stream: Ignored", "WEBCALL")
                                     End If
@@ -412,12 +412,10 @@ Public Class frmMain
                         'do nothing
                     End Try
 
-                    Dim iResult As Double
+                    Dim dlgResult As DialogResult
 
-                    iResult = MessageBox.Show("The pdf downloaded for label " & lstData(i).LabelId & " is not valid. This label will not be printed.", "Invalid Label File", MessageBoxButtons.AbortRetryIgnore, MessageBoxIcon.Warning)
-                    ' MessageBox returns DialogResult, where Abort = 3, Retry = 4 and Ignore = 5.
-                    ' The numeric checks below rely on those values.
-                    If iResult = 4 Then  'Retry
+                    dlgResult = MessageBox.Show("The pdf downloaded for label " & lstData(i).LabelId & " is not valid. This label will not be printed.", "Invalid Label File", MessageBoxButtons.AbortRetryIgnore, MessageBoxIcon.Warning)
+                    If dlgResult = DialogResult.Retry Then
                         bStreamNotValid = True
                     End If
 
@@ -427,7 +425,7 @@ Public Class frmMain
                         End If
                     End If
 
-                    If iResult = 3 Then  'Abort
+                    If dlgResult = DialogResult.Abort Then
                         If bLogError Then
                             Write_To_Log("The pdf downloaded for label " & lstData(i).LabelId & " is not valid. This label will not be printed. Aborted", "ERROR")
                         End If
@@ -444,8 +442,8 @@ Public Class frmMain
                 End If
 
             Catch ex As Exception
-                Dim result As Double = MessageBox.Show("Label could not be generated for " & lstData(i).LabelId & ": " & lstData(i).Sku & vbNewLine & ex.Message, "Error Generating Label", MessageBoxButtons.AbortRetryIgnore, MessageBoxIcon.Warning)
-                If result = 3 Then   'Abort Printing
+                Dim result As DialogResult = MessageBox.Show("Label could not be generated for " & lstData(i).LabelId & ": " & lstData(i).Sku & vbNewLine & ex.Message, "Error Generating Label", MessageBoxButtons.AbortRetryIgnore, MessageBoxIcon.Warning)
+                If result = DialogResult.Abort Then
                     If bLogError Then
                         Write_To_Log("Label could not be generated for " & lstData(i).LabelId & ": " & lstData(i).Sku & ex.Message & ": Aborted", "ERROR")
                     End If
@@ -453,12 +451,12 @@ Public Class frmMain
                     GoTo CleanUp
                 End If
 
-                If result = 4 Then  'Retry
+                If result = DialogResult.Retry Then
                     If bLogError Then
                         Write_To_Log("Label could not be generated for " & lstData(i).LabelId & ": " & lstData(i).Sku & ex.Message & ": Retried", "ERROR")
 
                     End If
-                    ' Same retry trick as for an invalid PDF. Ignore (5) falls through, and the
+                    ' Same retry trick as for an invalid PDF. Ignore falls through, and the
                     ' label is left out of lstFilesToPrint.
                     i -= 1
 
@@ -777,7 +775,7 @@ CleanUp:
                 Catch ex As Exception
                     ' Retry rereads the same file. Abort sets _aborted and drops all labels read
                     ' so far. Ignore skips only this file.
-                    Dim result As Double = MessageBox.Show("Unable to read the text file: " & vbNewLine & vbTab & sFilename & vbNewLine & vbNewLine & ex.Message, "Error", MessageBoxButtons.AbortRetryIgnore, MessageBoxIcon.Error)
+                    Dim result As DialogResult = MessageBox.Show("Unable to read the text file: " & vbNewLine & vbTab & sFilename & vbNewLine & vbNewLine & ex.Message, "Error", MessageBoxButtons.AbortRetryIgnore, MessageBoxIcon.Error)
                     Select Case result
                         Case DialogResult.Retry
                             Continue While
