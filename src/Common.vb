@@ -9,7 +9,7 @@ Public Class Common
     Public Shared _baseDir As String = Common.Add_Trailing_BackSlash(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)) & "Label Print Manager\"
     Declare Function FindExecutable Lib "shell32.dll" Alias "FindExecutableA" (ByVal lpFile As String, ByVal lpDirectory As String, ByVal lpResult As String) As Long
     Public Shared _logFileName As String
-    Public Shared _logFilePath = Common.Add_Trailing_BackSlash(_baseDir) & "Logs\"
+    Public Shared _logFilePath As String = Common.Add_Trailing_BackSlash(_baseDir) & "Logs\"
     Public Shared _bLogError As Boolean = False
     ''' <summary>
     ''' Appends one line, "yyyy-MM-dd:HHmmss&lt;TAB&gt;type&lt;TAB&gt;text", and creates the Logs
@@ -140,7 +140,7 @@ Public Class Common
                 While reader.Read()
                     If reader.NodeType = XmlNodeType.Element Then
                         If reader.Name = name Then
-                            Return reader.ReadInnerXml().ToString().Trim()
+                            Return reader.ReadInnerXml().Trim()
                         End If
                     End If
                 End While

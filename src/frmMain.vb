@@ -849,7 +849,7 @@ CleanUp:
         ' ending at the first null character.
         Dim sPdfDirectory As String = Space(255) 'returns the directory path in which the program resides
         Dim sExeName As String = ""
-        Dim retVal As Object = Nothing
+        Dim retVal As Long
         Dim pdfProcess As New Process
         Dim actualPdfPath As String = fileToPrint
         Dim paperSizeToPrint As New PaperSize
@@ -886,7 +886,7 @@ CleanUp:
             End If
             MessageBox.Show("Could not print the pdf file containing the labels." & vbNewLine & "PDF program cannot be found.", "Error Printing", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Else
-            Dim sDefaultPdfProgram As String = Trim(sExeName.ToString)
+            Dim sDefaultPdfProgram As String = Trim(sExeName)
 
             ' The reader is started with /t, the quoted file and the quoted printer name.
             Dim pdfPrinterProcess As New ProcessStartInfo(sDefaultPdfProgram, " /t " & Chr(34) & fileToPrint & Chr(34) & " " & Chr(34) & printerName & Chr(34) & " ")
