@@ -46,7 +46,6 @@ Public Class CreateNupPDF
         Dim dSpacing As Double
 
         Dim id As Integer
-        Dim byteArray As Byte()
 
 
         id = qp.LoadFromString(InputFile.ToArray, "")
@@ -120,10 +119,7 @@ Public Class CreateNupPDF
             End If
         End While
 
-        byteArray = qp.SaveToString()
-        Dim stream As New MemoryStream(byteArray)
-
-        Return stream
+        Return New MemoryStream(qp.SaveToString())
     End Function
 
     ''' <summary>
@@ -151,8 +147,7 @@ Public Class CreateNupPDF
     ''' </summary>
     Private Sub AddLabelsToPage(ByVal qp As Label_Print_Manager.QuickPDFDLL0816.PDFLibrary, ByVal id As Integer, ByVal cHeightPos As Double, ByVal cWidthPos As Double, ByVal heightSpacing As Double, ByVal labelWidth As Double, ByVal labelHeight As Double, ByVal nbrOfLabel As Integer)
 
-        Dim labelCount As Integer = 0
-        For I = labelCount To nbrOfLabel - 1
+        For I = 0 To nbrOfLabel - 1
             qp.DrawCapturedPage(id, cWidthPos, cHeightPos, labelWidth, labelHeight)
             cHeightPos = cHeightPos + heightSpacing
         Next

@@ -122,12 +122,10 @@ Public Class PDF_Merger
 
   Private Function GetPageCount(pdfFile As String) As Integer
 
-    Dim numberOfPages As Integer
     Dim doc As org.pdfbox.pdmodel.PDDocument = Nothing
     Try
-      doc = org.pdfbox.pdmodel.PDDocument.[load](pdfFile)
-      numberOfPages = doc.getNumberOfPages()
-      Return numberOfPages
+      doc = org.pdfbox.pdmodel.PDDocument.load(pdfFile)
+      Return doc.getNumberOfPages()
 
     Catch ex As Exception
       WriteToLog("GetPageCount(" & pdfFile & "): " & ex.Message)

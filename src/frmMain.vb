@@ -79,7 +79,6 @@ Public Class frmMain
 
     Private Sub cmdPrint_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdPrint.Click, miPrint.Click
 
-        Dim sChar As String = ""
         Dim bLoggingUi As Boolean = ReadRegistry("LogUi")
         Dim bLogError As Boolean = ReadRegistry("LogErrors")
         Dim bLogWebCalls As Boolean = ReadRegistry("LogWebCalls")
@@ -114,13 +113,9 @@ Public Class frmMain
         Dim lstData = From lbl In lstRawData _
                       Order By lbl.FilePath, lbl.OrderNum, lbl.ShipmentId, lbl.SkuId
         Dim lstFilesToPrint As New List(Of String)
-        Dim lstTextFiles As New List(Of String)
-        Dim lstNoTxtFilesToPrint As New List(Of String)
         Dim sCode As String = ""
         Dim sLabelId As String = ""
         Dim sImageRes As String = ""
-        Dim sValue As String = ""
-        Dim sFilename As String = ""
         Dim sTier As String = ""
         Dim sCustom As String = ""
         Dim sVintage As String = ""
@@ -252,9 +247,8 @@ Public Class frmMain
 
 
                     'Parse Scene7 response
-                    Dim xmlDoc As New XDocument
                     ' Malformed XML throws here and reaches the outer Catch.
-                    xmlDoc = XDocument.Parse(sXml)
+                    Dim xmlDoc As XDocument = XDocument.Parse(sXml)
 
 
                     'Make sure the response is good, and if not, Throw an error
@@ -265,8 +259,7 @@ Public Class frmMain
                     ' throws as well. Both go to the outer Catch and its Abort/Retry/Ignore
                     ' dialog.
                     If Not resp.Element(ns + "Status").Value.Equals("Success") Then
-                        Dim ex As New Exception("Error with Scene7 request")
-                        Throw ex
+                        Throw New Exception("Error with Scene7 request")
                     End If
 
 
@@ -315,7 +308,6 @@ Public Class frmMain
                     Dim dStart As DateTime = Date.Now
                     While True
                         Try
-                            Dim bTimedOut As Boolean = False
                             If Common.ReadRegistry("TimeOut") <> "" Then
                                 ' The TimeOut setting is in milliseconds and is converted to
                                 ' seconds here: 30000 becomes 30.
@@ -327,8 +319,7 @@ Public Class frmMain
                                 Threading.Thread.Sleep(500)
                             Loop
                             If memoryStream.Length < responsePost.ContentLength Then
-                                Dim ex As New Exception("This label is taking longer than expected to load.")
-                                Throw ex
+                                Throw New Exception("This label is taking longer than expected to load.")
                             End If
                             Exit While
                         Catch ex As Exception
