@@ -126,18 +126,18 @@ Public Class CreateNupPDF
     ''' Starts one slot lower than later pages, leaving the top slot for the header. The incoming
     ''' cHeightPos is ignored.
     ''' </summary>
-    Private Sub AddFirstPage(ByVal qp As Label_Print_Manager.QuickPDFDLL0816.PDFLibrary, ByVal id As Integer, ByVal cHeightPos As Double, ByVal startingHeihgt As Double, ByVal cWidthPos As Double, ByVal heightSpacing As Double, ByVal labelWidth As Double, ByVal labelHeight As Double, ByVal nbrOfLabel As Integer)
+    Private Sub AddFirstPage(ByVal qp As Label_Print_Manager.QuickPDFDLL0816.PDFLibrary, ByVal id As Integer, ByVal cHeightPos As Double, ByVal startingHeight As Double, ByVal cWidthPos As Double, ByVal heightSpacing As Double, ByVal labelWidth As Double, ByVal labelHeight As Double, ByVal nbrOfLabel As Integer)
         cHeightPos = 0
-        cHeightPos = cHeightPos + startingHeihgt
+        cHeightPos = cHeightPos + startingHeight
         cHeightPos = cHeightPos + heightSpacing
         AddLabelsToPage(qp, id, cHeightPos, cWidthPos, heightSpacing, labelWidth, labelHeight, nbrOfLabel)
     End Sub
 
-    Private Sub AddOtherPages(ByVal qp As Label_Print_Manager.QuickPDFDLL0816.PDFLibrary, ByVal id As Integer, ByVal cHeightPos As Double, ByVal startingHeihgt As Double, ByVal cWidthPos As Double, ByVal heightSpacing As Double, ByVal labelWidth As Double, ByVal labelHeight As Double, ByVal nbrOfLabel As Integer)
+    Private Sub AddOtherPages(ByVal qp As Label_Print_Manager.QuickPDFDLL0816.PDFLibrary, ByVal id As Integer, ByVal cHeightPos As Double, ByVal startingHeight As Double, ByVal cWidthPos As Double, ByVal heightSpacing As Double, ByVal labelWidth As Double, ByVal labelHeight As Double, ByVal nbrOfLabel As Integer)
         qp.NewPage()
 
         cHeightPos = 0
-        cHeightPos = cHeightPos + startingHeihgt
+        cHeightPos = cHeightPos + startingHeight
         AddLabelsToPage(qp, id, cHeightPos, cWidthPos, heightSpacing, labelWidth, labelHeight, nbrOfLabel)
     End Sub
 

@@ -177,10 +177,10 @@ Public Class PDF_Merger
             Dim firstPage As org.pdfbox.pdmodel.PDPage = CType(allPages.[get](startPageNumber), org.pdfbox.pdmodel.PDPage)
             Dim fitWidthDestination As New org.pdfbox.pdmodel.interactive.documentnavigation.destination.PDPageFitWidthDestination()
             fitWidthDestination.setPage(firstPage)
-            Dim bookmark_1_1 As New org.pdfbox.pdmodel.interactive.documentnavigation.outline.PDOutlineItem()
-            bookmark_1_1.setDestination(fitWidthDestination)
-            bookmark_1_1.setTitle(bookMarkText)
-            pagesOutline.appendChild(bookmark_1_1)
+            Dim bookmark As New org.pdfbox.pdmodel.interactive.documentnavigation.outline.PDOutlineItem()
+            bookmark.setDestination(fitWidthDestination)
+            bookmark.setTitle(bookMarkText)
+            pagesOutline.appendChild(bookmark)
           Next
           ' Expanding both nodes shows the per-file entries when the PDF opens.
           pagesOutline.openNode()

@@ -838,7 +838,7 @@ CleanUp:
     Public Sub PrintLabels(ByVal fileToPrint As String, ByVal printerName As String, Optional ByVal paperSize As String = "", Optional ByVal bShowDialog As Boolean = True, Optional ByVal bShowLink As Boolean = True)
         ' This is a fixed 255-character buffer that FindExecutable fills with the program path,
         ' ending at the first null character.
-        Dim sPdfDirectory As String = Space(255) 'returns the directory path in which the program resides
+        Dim sExeBuffer As String = Space(255)
         Dim sExeName As String = ""
         Dim retVal As Long
         Dim pdfProcess As New Process
@@ -862,10 +862,10 @@ CleanUp:
 
 
         'Get the path to the executable that will run the pdf or doc
-        Dim arguement As String = ""
-        retVal = FindExecutable(actualPdfPath, arguement, sPdfDirectory)
+        Dim sDirectory As String = ""
+        retVal = FindExecutable(actualPdfPath, sDirectory, sExeBuffer)
         ' The exe path is everything before the first null character in the buffer.
-        sExeName = Mid(sPdfDirectory, 1, InStr(sPdfDirectory, vbNullChar) - 1)
+        sExeName = Mid(sExeBuffer, 1, InStr(sExeBuffer, vbNullChar) - 1)
 
         'Make sure there is an executable to run the pdf or doc. Would be unusual to not have adobe reader
         'installed.
