@@ -25,7 +25,7 @@ Partial Class frmPdfUrl
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmPdfUrl))
         Me.cmdCancel = New System.Windows.Forms.Button()
         Me.cmdOk = New System.Windows.Forms.Button()
-        Me.lblFtpLabel = New System.Windows.Forms.Label()
+        Me.lblUrlLabel = New System.Windows.Forms.Label()
         Me.txtUrl = New System.Windows.Forms.TextBox()
         Me.lblService = New System.Windows.Forms.Label()
         Me.cboService = New System.Windows.Forms.ComboBox()
@@ -52,14 +52,14 @@ Partial Class frmPdfUrl
         Me.cmdOk.Text = "OK"
         Me.cmdOk.UseVisualStyleBackColor = True
         '
-        'lblFtpLabel
+        'lblUrlLabel
         '
-        Me.lblFtpLabel.AutoSize = True
-        Me.lblFtpLabel.Location = New System.Drawing.Point(8, 27)
-        Me.lblFtpLabel.Name = "lblFtpLabel"
-        Me.lblFtpLabel.Size = New System.Drawing.Size(80, 13)
-        Me.lblFtpLabel.TabIndex = 3
-        Me.lblFtpLabel.Text = "HTTP Address:"
+        Me.lblUrlLabel.AutoSize = True
+        Me.lblUrlLabel.Location = New System.Drawing.Point(8, 27)
+        Me.lblUrlLabel.Name = "lblUrlLabel"
+        Me.lblUrlLabel.Size = New System.Drawing.Size(80, 13)
+        Me.lblUrlLabel.TabIndex = 3
+        Me.lblUrlLabel.Text = "HTTP Address:"
         '
         'txtUrl
         '
@@ -114,7 +114,7 @@ Partial Class frmPdfUrl
         Me.Controls.Add(Me.cboService)
         Me.Controls.Add(Me.lblService)
         Me.Controls.Add(Me.txtUrl)
-        Me.Controls.Add(Me.lblFtpLabel)
+        Me.Controls.Add(Me.lblUrlLabel)
         Me.Controls.Add(Me.cmdOk)
         Me.Controls.Add(Me.cmdCancel)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
@@ -126,7 +126,7 @@ Partial Class frmPdfUrl
     End Sub
     Friend WithEvents cmdCancel As System.Windows.Forms.Button
     Friend WithEvents cmdOk As System.Windows.Forms.Button
-    Friend WithEvents lblFtpLabel As System.Windows.Forms.Label
+    Friend WithEvents lblUrlLabel As System.Windows.Forms.Label
     Friend WithEvents txtUrl As System.Windows.Forms.TextBox
     Friend WithEvents lblService As System.Windows.Forms.Label
     Friend WithEvents cboService As System.Windows.Forms.ComboBox

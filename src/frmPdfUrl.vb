@@ -11,7 +11,7 @@ Public Class frmPdfUrl
         Me.Close()
     End Sub
 
-    Private Sub frmDataSource_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmPdfUrl_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         With cboService
             .Items.Clear()
             .Items.Add("GetOrderS7url")

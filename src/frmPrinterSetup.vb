@@ -100,7 +100,7 @@ Public Class frmPrinterSetup
         End Try
     End Sub
 
-    Private Sub frmPrinterSelection_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmPrinterSetup_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Call UpdateForm()
     End Sub
 #End Region
