@@ -786,7 +786,7 @@ CleanUp:
             ' with fewer than 15 tab-separated fields, a blank one included, is skipped.
             For i = iHeaderOffset To lines.Count - 1
                 Dim sValue As String = lines(i)
-                Dim arr() As String = sValue.Split(Chr(9))
+                Dim arr() As String = sValue.Split(ControlChars.Tab)
                 If arr.Length <= TxtFile.SKU_ID Then Continue For
                 Dim lbl As New Label
                 With lbl
@@ -880,7 +880,7 @@ CleanUp:
             Dim sDefaultPdfProgram As String = Trim(sExeName)
 
             ' The reader is started with /t, the quoted file and the quoted printer name.
-            Dim pdfPrinterProcess As New ProcessStartInfo(sDefaultPdfProgram, " /t " & Chr(34) & fileToPrint & Chr(34) & " " & Chr(34) & printerName & Chr(34) & " ")
+            Dim pdfPrinterProcess As New ProcessStartInfo(sDefaultPdfProgram, " /t " & ControlChars.Quote & fileToPrint & ControlChars.Quote & " " & ControlChars.Quote & printerName & ControlChars.Quote & " ")
             pdfProcess.StartInfo = pdfPrinterProcess
 
             'This prevents a second window from popping up on computers with dual monitors
