@@ -7,11 +7,11 @@ Public Class frmFinished
     ''' Path of the PDF for manual printing; set it before the form is shown, because Load hides the
     ''' link when the path is empty.
     ''' </summary>
-    Public Property MergedFile As Object
+    Public Property MergedFile As String
         Get
             Return _mergedFile
         End Get
-        Set(ByVal Value As Object)
+        Set(ByVal Value As String)
             _mergedFile = Value
         End Set
     End Property

@@ -50,7 +50,7 @@ Public Class PrintTests
                 Sub(f)
                     Dim finished = DirectCast(f, frmFinished)
                     If mergedPages = 0 Then
-                        Dim merged As New PdfReader(CStr(finished.MergedFile))
+                        Dim merged As New PdfReader(finished.MergedFile)
                         mergedPages = merged.NumberOfPages
                         mergedText = String.Concat(Enumerable.Range(1, merged.XrefSize - 1).Select(Function(n) merged.GetPdfObject(n)).OfType(Of PrStream)().Select(Function(st) Text.Encoding.ASCII.GetString(PdfReader.GetStreamBytes(st))))
                     End If
